@@ -825,6 +825,7 @@ Partial Public Class Form1
         '
         'Form1
         '
+        Me.ClientSize = New System.Drawing.Size(244, 272)
         Me.Controls.Add(Me.Panel7)
         Me.Controls.Add(Me.PictureBox4)
         Me.Controls.Add(Me.TextBox1)

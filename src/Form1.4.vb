@@ -384,7 +384,7 @@ Partial Public Class Form1
             numSats = Val(sat_num) + 1
             e.Graphics.Clear(Color.Blue)
 
-            e.Graphics.FillRectangle(New SolidBrush(Color.Red), 1, 1, ((((PictureBox2.Width) * (numSats / 12)) - 1)), 4)
+            e.Graphics.FillRectangle(New SolidBrush(Color.Red), 1, 1, CInt((((PictureBox2.Width) * (numSats / 12)) - 1)), 4)
             e.Graphics.Dispose()
         Catch ex As Exception
 

@@ -74,7 +74,7 @@ Partial Public Class Form1
         mph = False
         setLabels()
     End Sub
-    Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
         Dim a As New About
         a.Show()
     End Sub

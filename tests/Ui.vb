@@ -1,0 +1,68 @@
+' Helpers that drive Form1 as a user would: each test in a new working directory (where the
+' program keeps its files and finds its ports), message boxes answered with Yes or OK.
+Imports System.IO
+Imports System.Reflection
+
+Public Module Ui
+    Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+    ' The text of every message box answered so far, and what the window showed behind it.
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Behind As New List(Of String)
+    Private answerer As Timer
+
+    Public Sub NewDirectory()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "finduYou-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Environment.CurrentDirectory = folder
+    End Sub
+
+    ' Starts the program's window in the current directory, optionally with a settings file.
+    Public Function Start(ParamArray settings() As String) As Form1
+        If settings.Length > 0 Then File.WriteAllLines("\My Documents\finduSave.txt", settings)
+        If answerer Is Nothing Then
+            answerer = New Timer With {.Interval = 50}
+            AddHandler answerer.Tick, AddressOf AnswerMessageBox
+            answerer.Start()
+        End If
+        Messages.Clear()
+        Behind.Clear()
+        Dim form As New Form1
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
+        For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If box.GetType().Name <> "MessageBoxForm" Then Continue For
+            Messages.Add(CStr(box.GetType().GetField("msgbox_text", Members).GetValue(box)))
+            Behind.Add(Application.OpenForms.OfType(Of Form1)().First().TextBox1.Text)
+            For Each b As Button In box.Controls.OfType(Of Button)()
+                If b.Text.Replace("&", "") = "Yes" OrElse b.Text = "OK" Then b.PerformClick() : Exit For
+            Next
+        Next
+    End Sub
+
+    ' Lets the window work until the condition holds, for at most the given seconds.
+    Public Function Pump(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 10) As Boolean
+        Dim deadline As DateTime = Now.AddSeconds(seconds)
+        Do
+            Application.DoEvents()
+            If condition() Then Return True
+            Threading.Thread.Sleep(20)
+        Loop While Now < deadline
+        Return False
+    End Function
+
+    Public Function GetField(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, Members).GetValue(target)
+    End Function
+
+    Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
+        target.GetType().GetField(name, Members).SetValue(target, value)
+    End Sub
+
+    Public Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, Members).Invoke(target, args)
+    End Function
+End Module
