@@ -407,7 +407,7 @@ Partial Public Class Form1
                 Dim latEnd As Decimal = Convert.ToDecimal(trmlatBoxText)
                 Dim lonEnd As Decimal = Convert.ToDecimal(trmlonBoxText)
 
-                volTage = 111.12 * Math.Acos((Math.Sin(Convert.ToDouble(latStart))) * (Math.Sin(Convert.ToDouble(latEnd))) + (Math.Cos(Convert.ToDouble(latStart))) * (Math.Cos(Convert.ToDouble(latEnd))) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart))))
+                volTage = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
                 dxSinceUpdate = Convert.ToInt32(Int((volTage) * (New Decimal(1000))))
                 Label3.Text = "dx:" & dxSinceUpdate & "m"
             Else
@@ -416,7 +416,7 @@ Partial Public Class Form1
                 Dim latEnd As Decimal = Convert.ToDecimal(LatBox.Text)
                 Dim lonEnd As Decimal = Convert.ToDecimal(LonBox.Text)
 
-                volTage = 111.12 * Math.Acos((Math.Sin(Convert.ToDouble(latStart))) * (Math.Sin(Convert.ToDouble(latEnd))) + (Math.Cos(Convert.ToDouble(latStart))) * (Math.Cos(Convert.ToDouble(latEnd))) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart))))
+                volTage = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
                 dxSinceUpdate = Convert.ToInt32(Int((volTage) * (New Decimal(1000))))
                 Label3.Text = "dx:" & dxSinceUpdate & "m"
             End If

@@ -2,6 +2,8 @@ Imports System.IO
 
 ' Starting the program: the saved settings or, with none, the ports found.
 Public Class StartTests
+    Inherits UiTest
+
     <Fact>
     Public Sub StartShowsTheSavedSettings()
         NewDirectory()
@@ -12,7 +14,6 @@ Public Class StartTests
         Assert.Contains("CommPort:3  Baud:9600", form.TextBox1.Text)
         Assert.Contains("Interval: 2 minutes", form.TextBox1.Text)
         Assert.Equal("PASS12", GetField(form, "pword"))
-        form.Close()
     End Sub
 
     <Fact>
@@ -23,6 +24,5 @@ Public Class StartTests
         Dim form As Form1 = Start()
         Assert.Contains("Use the setup menu", Messages.Single())
         Assert.Equal("WELCOME!  Ports found:" & vbCrLf & "COM2  COM7  ", Behind.Single())
-        form.Close()
     End Sub
 End Class

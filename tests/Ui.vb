@@ -10,6 +10,8 @@ Public Module Ui
     Public ReadOnly Behind As New List(Of String)
     Private answerer As Timer
 
+    Public ReadOnly Feeders As New List(Of Feeder)
+
     Public Sub NewDirectory()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "finduYou-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
@@ -54,15 +56,38 @@ Public Module Ui
         Return False
     End Function
 
+    ' A private field, or a private WithEvents member such as objPort.
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
-        Return target.GetType().GetField(name, Members).GetValue(target)
+        Dim field As FieldInfo = target.GetType().GetField(name, Members)
+        If field Is Nothing Then Return target.GetType().GetProperty(name, Members).GetValue(target)
+        Return field.GetValue(target)
     End Function
 
     Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
         target.GetType().GetField(name, Members).SetValue(target, value)
     End Sub
 
+    ' Presses a toolbar button: 1 start/stop, 2 message, 3 exit.
+    Public Sub PressButton(ByVal form As Form1, ByVal index As Integer)
+        CallPrivate(form, "ToolBar1_ButtonClick", form.ToolBar1, New ToolBarButtonClickEventArgs(form.ToolBar1.Buttons(index)))
+    End Sub
+
     Public Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, Members).Invoke(target, args)
     End Function
 End Module
+
+' Each test closes the windows and ports it leaves, passing or failing.
+Public MustInherit Class UiTest
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            form.Close()
+        Next
+        For Each port As Feeder In Feeders
+            port.Dispose()
+        Next
+        Feeders.Clear()
+    End Sub
+End Class
