@@ -279,7 +279,7 @@ Partial Public Class Form1
 
             Catch ex As Exception
 
-
+                lostConFlag = True
                 TextBox1.Text = "Lost connection " & CStr(lostConCounter)
                 lostConCounter = lostConCounter + 1
                 If (lostConCounter > 10 And MenuItem28.Checked = True) Then

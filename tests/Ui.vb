@@ -81,7 +81,7 @@ End Module
 Public MustInherit Class UiTest
     Implements IDisposable
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
             form.Close()
         Next
