@@ -34,8 +34,16 @@ Public Module Ui
         Return form
     End Function
 
+    ' What the user types into the next input box.
+    Public Typed As String = ""
+
     Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
         For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Dim input As TextBox = box.Controls.OfType(Of TextBox)().FirstOrDefault()
+            If input IsNot Nothing AndAlso Not TypeOf box Is Form1 Then
+                input.Text = Typed
+                box.AcceptButton.PerformClick()
+            End If
             If box.GetType().Name <> "MessageBoxForm" Then Continue For
             Messages.Add(CStr(box.GetType().GetField("msgbox_text", Members).GetValue(box)))
             Behind.Add(Application.OpenForms.OfType(Of Form1)().First().TextBox1.Text)
