@@ -94,7 +94,8 @@ Namespace SerialNET
                 End Try
                 If source IsNot stream Then Return
                 If count <= 0 Then
-                    OnParent(Sub() If source Is stream Then RaiseEvent OnForceClose(If(count = 0, 0, 5)))
+                    ' The code is 0 at the end of the stream, -1 when reading failed.
+                    OnParent(Sub() If source Is stream Then RaiseEvent OnForceClose(count))
                     Return
                 End If
                 SyncLock buffer

@@ -16,10 +16,6 @@ Public Class GpsTests
         Return Start("127.0.0.1:1", "N0CALL", "o`rrPQ", "1", "30000", "True", "True", "False", "9600", "0", "0")
     End Function
 
-    Private Shared Function PortOf(ByVal form As Form1) As Port
-        Return CType(GetField(form, "objPort"), Port)
-    End Function
-
     <Fact>
     Public Sub StartStopOpensThePortAndCountsDown()
         Dim gps As Feeder = Nothing
@@ -90,7 +86,6 @@ Public Class GpsTests
         Dim form As Form1 = StartWithGps(gps)
         PressButton(form, 1)
         gps.Send(Rmc, Gga, Rmc, Gga, Gsv)
-        Dim port As Port = PortOf(form)
         Assert.True(Pump(Function() CType(GetField(form, "siGs"), Integer())(0) = 46))
         Dim bitmap As Bitmap = CType(GetField(form, "myBitMap"), Bitmap)
         form.PictureBox3.Refresh()

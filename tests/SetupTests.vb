@@ -1,5 +1,4 @@
 Imports System.IO
-Imports SerialNET
 
 ' The Setup and About menus, the unit menus and the settings file.
 Public Class SetupTests
@@ -29,7 +28,7 @@ Public Class SetupTests
         PressButton(form, 1)
         form.MenuItem1.PerformClick()
         Assert.True(form.NumericUpDown1.Visible)
-        Assert.False(CType(GetField(form, "objPort"), Port).Enabled)
+        Assert.False(PortOf(form).Enabled)
         Assert.False(form.Timer1.Enabled)
         Assert.Equal(0, form.ToolBarButton1.ImageIndex)
         form.NumericUpDown1.Value = 90
@@ -86,7 +85,7 @@ Public Class SetupTests
         form.RadioButton3.PerformClick()
         Assert.False(form.Panel1.Visible)
         Assert.False(form.Timer1.Enabled)
-        Assert.False(CType(GetField(form, "objPort"), Port).Enabled)
+        Assert.False(PortOf(form).Enabled)
         Assert.Contains("CommPort:3  Baud:4800", form.TextBox1.Text)
         form.RadioButton15.PerformClick()
         Assert.Contains("CommPort:0  Baud:4800", form.TextBox1.Text)
@@ -96,7 +95,7 @@ Public Class SetupTests
         form.RadioButton11.PerformClick()
         Assert.False(form.Panel4.Visible)
         Assert.Contains("CommPort:0  Baud:19200", form.TextBox1.Text)
-        Assert.Equal(19200, CType(GetField(form, "objPort"), Port).BaudRate)
+        Assert.Equal(19200, PortOf(form).BaudRate)
         form.RadioButton16.PerformClick()
         Assert.Equal(57600, GetField(form, "bRate"))
 
@@ -143,7 +142,7 @@ Public Class SetupTests
         form = Start()
         Assert.True(form.MenuItem28.Checked)
         Assert.Equal(1, form.ToolBarButton1.ImageIndex)
-        Assert.True(CType(GetField(form, "objPort"), Port).Enabled)
+        Assert.True(PortOf(form).Enabled)
         Assert.True(form.Timer1.Enabled)
         form.MenuItem28.PerformClick()
         Assert.False(form.MenuItem28.Checked)

@@ -75,6 +75,10 @@ Public Module Ui
         target.GetType().GetField(name, Members).SetValue(target, value)
     End Sub
 
+    Public Function PortOf(ByVal form As Form1) As SerialNET.Port
+        Return CType(GetField(form, "objPort"), SerialNET.Port)
+    End Function
+
     ' Presses a toolbar button: 1 start/stop, 2 message, 3 exit.
     Public Sub PressButton(ByVal form As Form1, ByVal index As Integer)
         CallPrivate(form, "ToolBar1_ButtonClick", form.ToolBar1, New ToolBarButtonClickEventArgs(form.ToolBar1.Buttons(index)))
