@@ -4,7 +4,7 @@ Partial Public Class Form1
     Public Class About
         Inherits System.Windows.Forms.Form
 
-        Friend WithEvents Label1 As New System.Windows.Forms.Label
+        Friend Label1 As New System.Windows.Forms.Label
         Friend WithEvents Button1 As New System.Windows.Forms.Button
 
         Public Sub New()
