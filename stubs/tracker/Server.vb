@@ -68,14 +68,12 @@ Public Class Server
                 body = Page("Message for " & query("to") & " waiting")
             ElseIf path.StartsWith("/images/") Then
                 body = TrackImage(IO.Path.GetFileNameWithoutExtension(path))
-            ElseIf path = "/cgi-bin/mapper/map.gif" OrElse path = "/cgi-bin/mapgen" Then
+            ElseIf path = "/cgi-bin/mapper/map.gif" OrElse path = "/cgi-bin/mapgen" OrElse path = "/mqmap.gif" Then
                 body = Map(query("lat"), query("lon"), query("wid"), query("ht"), CInt(query("iwd")), CInt(query("iht")), query("mark"))
             ElseIf path = "/pda/maps.adp" Then
                 Dim zoom As Double = 0.4 / Math.Pow(2, CInt(query("zoom")) - 4)
                 Dim link As String = "http://mq-mapgend.stand-in/mqmap.gif?lat=" & query("latitude") & "&lon=" & query("longitude") & "&wid=" & zoom & "&ht=" & zoom & "&iwd=148&iht=148&mark=" & query("longitude") & "," & query("latitude")
                 body = Page("<img src=""" & link & """ alt=""map"">")
-            ElseIf path = "/mqmap.gif" Then
-                body = Map(query("lat"), query("lon"), query("wid"), query("ht"), 148, 148, query("mark"))
             Else
                 context.Response.StatusCode = 404
                 body = Page("Not found")
