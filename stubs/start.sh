@@ -6,7 +6,7 @@ set -e
 top=$(cd "$(dirname "$0")/.." && pwd)
 dotnet build "$top/src/finduYou.vbproj" -v q -nologo
 dotnet build "$top/stubs/tracker/Tracker.vbproj" -v q -nologo
-port=$(sed -n 4p '\My Documents\finduSave.txt' 2>/dev/null)
+port=$(sed -n 4p '\My Documents\finduSave.txt' 2>/dev/null || true)
 trap 'kill 0' EXIT
 "$top/stubs/gps.sh" "COM${port:-0}" 2>gps.log &
 mono "$top/stubs/tracker/bin/Debug/net48/Tracker.exe" 8123 >tracker.log &
