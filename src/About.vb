@@ -11,6 +11,7 @@ Partial Public Class Form1
             Dim main As Form1 = Application.OpenForms.OfType(Of Form1)().First()
             Me.Text = "About"
             Me.ClientSize = New System.Drawing.Size(240, 96)
+            Me.Font = New System.Drawing.Font("Tahoma", 8.0!)
             Me.Label1.Location = New System.Drawing.Point(8, 16)
             Me.Label1.Size = New System.Drawing.Size(224, 20)
             Me.Label1.Text = main.Text & " " & main.Version

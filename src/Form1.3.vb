@@ -443,6 +443,7 @@ Partial Public Class Form1
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton1)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton3)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton4)
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.ToolBar1.ImageList = Me.ImageList1
         '
         'ToolBarButton2
@@ -825,7 +826,8 @@ Partial Public Class Form1
         '
         'Form1
         '
-        Me.ClientSize = New System.Drawing.Size(244, 272)
+        Me.ClientSize = New System.Drawing.Size(244, 298)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.Controls.Add(Me.Panel7)
         Me.Controls.Add(Me.PictureBox4)
         Me.Controls.Add(Me.TextBox1)

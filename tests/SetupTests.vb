@@ -17,6 +17,7 @@ Public Class SetupTests
         Assert.True(about.Visible)
         Assert.Equal("About", about.Text)
         Assert.Contains(about.Controls.Cast(Of Control)(), Function(c) c.Text = "FindYou 1.25")
+        Assert.True(ShowsText(about.Controls.OfType(Of Button)().Single()))
         about.Controls.OfType(Of Button)().Single().PerformClick()
         Assert.True(about.IsDisposed)
     End Sub

@@ -17,6 +17,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub EveryButtonShowsItsText()
+        NewDirectory()
+        Dim form As Form1 = Start("127.0.0.1:8123", "N0CALL", "o`rrPQ", "3", "120000", "True", "True", "False", "9600", "0", "0")
+        Dim buttons As New List(Of Button)
+        Dim find As Action(Of Control) = Sub(c) If TypeOf c Is Button Then buttons.Add(c) Else c.Controls.Cast(Of Control)().ToList().ForEach(find)
+        find(form)
+        Assert.Equal(8, buttons.Count)
+        Assert.All(buttons, Sub(b) Assert.True(ShowsText(b), b.Text))
+    End Sub
+
+    <Fact>
     Public Sub StartWithoutSettingsListsThePortsFound()
         NewDirectory()
         File.WriteAllText("COM2", "")

@@ -79,10 +79,26 @@ Public Module Ui
         Return CType(GetField(form, "objPort"), SerialNET.Port)
     End Function
 
-    ' Presses a toolbar button: 1 start/stop, 2 message, 3 exit.
+    ' Presses a toolbar button: 1 start/stop, 2 message, 3 exit; only where a click on it reaches the toolbar.
     Public Sub PressButton(ByVal form As Form1, ByVal index As Integer)
+        Dim button As Rectangle = form.ToolBar1.Buttons(index).Rectangle
+        Dim centre As New Point(form.ToolBar1.Left + button.Left + button.Width \ 2, form.ToolBar1.Top + button.Top + button.Height \ 2)
+        Assert.Same(form.ToolBar1, form.GetChildAtPoint(centre))
         CallPrivate(form, "ToolBar1_ButtonClick", form.ToolBar1, New ToolBarButtonClickEventArgs(form.ToolBar1.Buttons(index)))
     End Sub
+
+    ' Whether a button draws its text: dark pixels inside its border.
+    Public Function ShowsText(ByVal button As Button) As Boolean
+        Using picture As New Bitmap(button.Width, button.Height)
+            button.DrawToBitmap(picture, New Rectangle(Point.Empty, button.Size))
+            For x As Integer = 3 To button.Width - 4
+                For y As Integer = 3 To button.Height - 4
+                    If picture.GetPixel(x, y).GetBrightness() < 0.3 Then Return True
+                Next
+            Next
+        End Using
+        Return False
+    End Function
 
     Public Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, Members).Invoke(target, args)
