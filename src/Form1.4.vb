@@ -44,7 +44,6 @@ Partial Public Class Form1
                 bRate = CType(stRead.ReadLine, Integer)
                 wpLat = stRead.ReadLine
                 wpLon = stRead.ReadLine
-                stRead.Close()
                 [chAr] = passwOrd.ToCharArray
                 pword = ""
                 For i = 0 To passwOrd.Length - 1
@@ -63,6 +62,10 @@ Partial Public Class Form1
                 MenuItem28.Checked = autoStart
             Catch ex As Exception
                 MsgBox("Delete old findusave.txt and restart", MsgBoxStyle.Information, "findusave.txt format error")
+            Finally
+                If Not (stRead Is Nothing) Then
+                    stRead.Close()
+                End If
             End Try
         Else
             TextBox1.Text = "WELCOME!  Ports found:" & vbCrLf
@@ -88,6 +91,7 @@ Partial Public Class Form1
                 objPort.StartTrigger = "$GPRMC"
                 objPort.EndTrigger = "*"
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information)
             End Try
             Timer1.Interval = interval
             Timer1.Enabled = True
@@ -109,7 +113,7 @@ Partial Public Class Form1
     Private Sub objPort_OnRead(ByVal Data As String) Handles objPort.OnRead
         ' Port is new Data
         Dim dataArr() As Char, delim As String, nmea As String, myArray() As String, typeSent As String
-        Dim nowKnots As Integer
+        Dim nowKnots As Double
         myArray = Nothing
         delim = ",*" & vbCrLf
         dataArr = delim.ToCharArray()
@@ -129,7 +133,7 @@ Partial Public Class Form1
                     If (Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ",") Then
                         myArray(7) = Trim(myArray(7).Replace(".", ","))
                     End If
-                    nowKnots = Int(myArray(7))
+                    nowKnots = CDbl(myArray(7))
                     If (mph = False) Then
                         speedBox.Text = Int(nowKnots * 1.852)
                     Else
@@ -232,7 +236,7 @@ Partial Public Class Form1
             Dim weBpage As String
 
             If server = "www.findu.com" Then
-                weBpage = "http://" & server & "/cgi-bin/inputpos.cgi?call=" & MyCall & "&passwd=" & pword & "&lat=" & latSignVar & Trim(LatBox.Text) & "&lon=" & lonSignVar & Trim(LonBox.Text)
+                weBpage = "http://" & server & "/cgi-bin/inputpos.cgi?call=" & MyCall & "&passwd=" & System.Uri.EscapeDataString(pword) & "&lat=" & latSignVar & Trim(LatBox.Text) & "&lon=" & lonSignVar & Trim(LonBox.Text)
             Else
                 Dim iSmap As String
                 If whichMap = 4 Then
@@ -240,20 +244,20 @@ Partial Public Class Form1
                 Else
                     iSmap = "no"
                 End If
-                weBpage = "http://" & server & "/webform1.aspx?name=" & MyCall & "&latitude=" & latSignVar & Trim(LatBox.Text) & "&longitude=" & lonSignVar & Trim(LonBox.Text) & "&speed=" & Trim(speedBox.Text) & "&msg=" & serverMsg & "&clearTrac=" & clearTrac & "&zoom=" & zooM & "&crs=" & crsBox.Text & "&ver=" & Version & "&alt=" & Label7.Text & "&passwd=" & pword & "&Smap=" & iSmap
+                weBpage = "http://" & server & "/webform1.aspx?name=" & MyCall & "&latitude=" & latSignVar & Trim(LatBox.Text) & "&longitude=" & lonSignVar & Trim(LonBox.Text) & "&speed=" & Trim(speedBox.Text) & "&msg=" & System.Uri.EscapeDataString(serverMsg) & "&clearTrac=" & clearTrac & "&zoom=" & zooM & "&crs=" & crsBox.Text & "&ver=" & Version & "&alt=" & Label7.Text & "&passwd=" & System.Uri.EscapeDataString(pword) & "&Smap=" & iSmap
             End If
 
             Dim resStream As Stream
             Dim res As HttpWebResponse
             Dim sr As StreamReader
             Dim uRi As Uri
-            uRi = New Uri(weBpage)
 
             Dim req As HttpWebRequest
             Dim myResponse As String
             Dim tstart As Integer
 
             Try
+                uRi = New Uri(weBpage)
                 req = WebRequest.Create(uRi)
                 req.Method = "GET"
                 req.Timeout = 20000
@@ -384,8 +388,7 @@ Partial Public Class Form1
             numSats = Val(sat_num) + 1
             e.Graphics.Clear(Color.Blue)
 
-            e.Graphics.FillRectangle(New SolidBrush(Color.Red), 1, 1, CInt((((PictureBox2.Width) * (numSats / 12)) - 1)), 4)
-            e.Graphics.Dispose()
+            e.Graphics.FillRectangle(Brushes.Red, 1, 1, CInt((((PictureBox2.Width) * (numSats / 12)) - 1)), 4)
         Catch ex As Exception
 
         End Try

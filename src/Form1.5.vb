@@ -46,12 +46,12 @@ Partial Public Class Form1
             ' The larger orange dot under the 5-pixel fix dot shows as an orange ring around it
             ' while lostConFlag is set.
             If lostConFlag = True Then
-                Gr.FillEllipse(New SolidBrush(Color.Orange), 11, 11, 8, 8)
+                Gr.FillEllipse(Brushes.Orange, 11, 11, 8, 8)
             End If
             If aquiredSats = "A" Then
-                Gr.FillEllipse(New SolidBrush(Color.Green), 13, 13, 5, 5)
+                Gr.FillEllipse(Brushes.Green, 13, 13, 5, 5)
             Else
-                Gr.FillEllipse(New SolidBrush(Color.Red), 13, 13, 5, 5)
+                Gr.FillEllipse(Brushes.Red, 13, 13, 5, 5)
             End If
 
             If MenuItem31.Checked = True Then
@@ -97,24 +97,28 @@ Partial Public Class Form1
                 Gr.DrawImage(bmWp, myRect, 0, 0, 31, 31, GraphicsUnit.Pixel, attr)
 
                 bmWp.Dispose()
-                Gr.DrawString(dx, New Font("Arial", 8, FontStyle.Regular), New SolidBrush(Color.Red), 1, 30)
+                Dim dxFont As New Font("Arial", 8, FontStyle.Regular)
+                Gr.DrawString(dx, dxFont, Brushes.Red, 1, 30)
+                dxFont.Dispose()
             End If
 
             'sig strength bars:
-            Gr.FillRectangle(New SolidBrush(Color.Red), 1, 88 - siGs(0), 6, siGs(0))
+            Gr.FillRectangle(Brushes.Red, 1, 88 - siGs(0), 6, siGs(0))
             ' Each signal bar rises from the y = 88 baseline by its siGs value in pixels. The bars
             ' are 6 px wide and placed 8 px apart.
-            Gr.FillRectangle(New SolidBrush(Color.Yellow), 9, 88 - siGs(1), 6, siGs(1))
-            Gr.FillRectangle(New SolidBrush(Color.Green), 17, 88 - siGs(2), 6, siGs(2))
-            Gr.FillRectangle(New SolidBrush(Color.Orange), 25, 88 - siGs(3), 6, siGs(3))
-            Gr.Dispose()
+            Gr.FillRectangle(Brushes.Yellow, 9, 88 - siGs(1), 6, siGs(1))
+            Gr.FillRectangle(Brushes.Green, 17, 88 - siGs(2), 6, siGs(2))
+            Gr.FillRectangle(Brushes.Orange, 25, 88 - siGs(3), 6, siGs(3))
         Catch Ex As Exception
+        Finally
+            If Not (Gr Is Nothing) Then
+                Gr.Dispose()
+            End If
         End Try
 
 
         Try
             e.Graphics.DrawImage(myBitMap, 0, 0)
-            e.Graphics.Dispose()
         Catch Ex As Exception
 
         End Try
@@ -377,11 +381,10 @@ Partial Public Class Form1
                         ' This copies the marked map onto the image PictureBox4 already holds, so
                         ' an image must already be present. The menu handlers put a placeholder
                         ' there when maps are first switched on.
+                        gr5.Dispose()
                         gr5 = Graphics.FromImage(Me.PictureBox4.Image)
                         gr5.DrawImage(bm5, 0, 0)
                         Me.PictureBox4.Refresh()
-                        gr5.Dispose()
-                        bm5.Dispose()
 
                     Else
                         Me.PictureBox4.Image = New Bitmap(stream6)
@@ -394,6 +397,12 @@ Partial Public Class Form1
                     End If
                     If Not stream6 Is Nothing Then
                         stream6.Close()
+                    End If
+                    If Not gr5 Is Nothing Then
+                        gr5.Dispose()
+                    End If
+                    If Not bm5 Is Nothing Then
+                        bm5.Dispose()
                     End If
                 End Try
             End If
@@ -446,10 +455,14 @@ Partial Public Class Form1
                     resp3 = req3.GetResponse
                     sr = New IO.StreamReader(resp3.GetResponseStream, System.Text.Encoding.ASCII)
                     str1 = sr.ReadToEnd()
-                    resp3.Close()
-                    sr.Close()
                 Catch ex As Exception
                 Finally
+                    If Not (sr Is Nothing) Then
+                        sr.Close()
+                    End If
+                    If Not (resp3 Is Nothing) Then
+                        resp3.Close()
+                    End If
                     req3 = Nothing
                     resp3 = Nothing
 
@@ -539,6 +552,7 @@ Partial Public Class Form1
                                     gr5.FillEllipse(New SolidBrush(Color.Black), (pointx - 2), (pointy - 2), 4, 4)
                                 End If
 
+                                gr5.Dispose()
                                 gr5 = Graphics.FromImage(PictureBox4.Image)
                                 gr5.DrawImage(bm5, 0, 0)
                                 Me.PictureBox4.Refresh()
@@ -547,10 +561,14 @@ Partial Public Class Form1
                             Else
                                 Me.PictureBox4.Image = New Bitmap(stream2)
                             End If
-                            stream2.Close()
-                            resp4.Close()
                         Catch ex As Exception
                         Finally
+                            If Not (stream2 Is Nothing) Then
+                                stream2.Close()
+                            End If
+                            If Not (resp4 Is Nothing) Then
+                                resp4.Close()
+                            End If
                             stream2 = Nothing
                             req4 = Nothing
                             resp4 = Nothing
@@ -565,6 +583,7 @@ Partial Public Class Form1
 
         Else
             ' A local image takes precedence over the built-in "maps off" image.
+            Me.PictureBox4.Image.Dispose()
             If System.IO.File.Exists("\My Documents\mapsOff.gif") Then
                 Me.PictureBox4.Image = New Bitmap("\My Documents\mapsOff.gif")
             Else

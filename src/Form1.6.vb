@@ -36,6 +36,7 @@ Partial Public Class Form1
         MenuItem17.Checked = False
         MenuItem29.Checked = False
         MenuItem30.Checked = False
+        PictureBox4.Image.Dispose()
         If File.Exists("\My Documents\mapsOff.gif") = True Then
             PictureBox4.Image = New Bitmap("\My Documents\mapsOff.gif")
         Else

@@ -1,8 +1,8 @@
 Imports System.Runtime.InteropServices
 
 Public Class msgSound
-    <DllImport("CoreDll.dll", EntryPoint:="PlaySound", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)> _
-    Public Shared Function WCE_PlaySound(<MarshalAs(UnmanagedType.VBByRefStr)> ByRef szSound As String, ByVal hMod As IntPtr, ByVal flags As Integer) As Integer
+    <DllImport("CoreDll.dll", EntryPoint:="PlaySound", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Unicode)> _
+    Public Shared Function WCE_PlaySound(ByVal szSound As String, ByVal hMod As IntPtr, ByVal flags As Integer) As Integer
 
     End Function
 

@@ -73,7 +73,7 @@ Public Class GpsTests
         form.MenuItem20.PerformClick()
         gps.Send(Rmc, Gga)
         Assert.True(Pump(Function() port.StartTrigger = "$GPGSV"))
-        Assert.Equal("38", form.speedBox.Text)
+        Assert.Equal("40", form.speedBox.Text)
         Assert.Equal("50", form.Label7.Text)
         gps.Send(Gsv)
         Assert.True(Pump(Function() port.StartTrigger = "$GPRMC"))

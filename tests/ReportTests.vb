@@ -109,6 +109,8 @@ Public Class ReportTests
         Assert.StartsWith("OK! Position stored" & vbCrLf & "Message received", form.TextBox1.Text)
         ' The message sound played, and the tick turned the timer back on.
         Assert.True(form.Timer1.Enabled)
+        File.WriteAllText("My Documents\msgSound.wav", "")
+        Assert.Equal(1, msgSound.WCE_PlaySound("My Documents\msgSound.wav", IntPtr.Zero, &H20001))
         form.Button4.PerformClick()
         Assert.False(form.Panel5.Visible)
 
@@ -145,7 +147,14 @@ Public Class ReportTests
 
     <Fact>
     Public Sub LostConnectionIsCountedAndEndsAnAutoStartedRun()
-        Dim form As Form1 = Tracking(autoStart:="True")
+        ' A server that is no host name is a lost connection too.
+        Dim form As Form1 = Tracking("my server")
+        Tick(form)
+        Assert.Equal("Lost connection 0", form.TextBox1.Text)
+        Assert.True(form.Timer1.Enabled)
+        form.Close()
+
+        form = Tracking(autoStart:="True")
         tracker.Stop()
         Tick(form)
         Assert.Equal("Lost connection 0", form.TextBox1.Text)
