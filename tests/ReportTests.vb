@@ -66,6 +66,14 @@ Public Class ReportTests
         Tick(form)
         Assert.EndsWith("Server responded  2 times", form.TextBox1.Text)
         Assert.Equal(2, Reports().Count)
+
+        ' A server that is no host name is a lost connection, and reporting goes on.
+        form.MenuItem3.PerformClick()
+        form.TextBox3.Text = "my server"
+        form.Button5.PerformClick()
+        Tick(form)
+        Assert.Equal("Lost connection 0", form.TextBox1.Text)
+        Assert.True(form.Timer1.Enabled)
     End Sub
 
     <Fact>
@@ -147,14 +155,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub LostConnectionIsCountedAndEndsAnAutoStartedRun()
-        ' A server that is no host name is a lost connection too.
-        Dim form As Form1 = Tracking("my server")
-        Tick(form)
-        Assert.Equal("Lost connection 0", form.TextBox1.Text)
-        Assert.True(form.Timer1.Enabled)
-        form.Close()
-
-        form = Tracking(autoStart:="True")
+        Dim form As Form1 = Tracking(autoStart:="True")
         tracker.Stop()
         Tick(form)
         Assert.Equal("Lost connection 0", form.TextBox1.Text)
