@@ -5,7 +5,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub PictureBox3_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox3.Paint
-        Dim dirCol As Integer
+        Dim course As Integer
         Dim Gr As Drawing.Graphics
         Dim Bearing As String
         Dim dx As String
@@ -13,14 +13,14 @@ Partial Public Class Form1
         ' The second Try still shows whatever myBitMap already holds.
         Try
             Gr = Graphics.FromImage(myBitMap)
-            dirCol = Val(crsBox.Text)
+            course = Val(crsBox.Text)
 
             Gr.Clear(Color.White)
 
             ' Each compass image covers a 45° sector centred on a cardinal or intercardinal
             ' heading. For example, 100 falls in 68-112 and picks image 2. Any value outside 0-359
             ' draws image 0.
-            Select Case dirCol
+            Select Case course
                 Case 338 To 359
                     Gr.DrawImage(Me.ImageList3.Images(0), 0, 0)
                 Case 0 To 22
@@ -103,12 +103,12 @@ Partial Public Class Form1
             End If
 
             'sig strength bars:
-            Gr.FillRectangle(Brushes.Red, 1, 88 - siGs(0), 6, siGs(0))
-            ' Each signal bar rises from the y = 88 baseline by its siGs value in pixels. The bars
+            Gr.FillRectangle(Brushes.Red, 1, 88 - signalStrength(0), 6, signalStrength(0))
+            ' Each signal bar rises from the y = 88 baseline by its signal strength in pixels. The bars
             ' are 6 px wide and placed 8 px apart.
-            Gr.FillRectangle(Brushes.Yellow, 9, 88 - siGs(1), 6, siGs(1))
-            Gr.FillRectangle(Brushes.Green, 17, 88 - siGs(2), 6, siGs(2))
-            Gr.FillRectangle(Brushes.Orange, 25, 88 - siGs(3), 6, siGs(3))
+            Gr.FillRectangle(Brushes.Yellow, 9, 88 - signalStrength(1), 6, signalStrength(1))
+            Gr.FillRectangle(Brushes.Green, 17, 88 - signalStrength(2), 6, signalStrength(2))
+            Gr.FillRectangle(Brushes.Orange, 25, 88 - signalStrength(3), 6, signalStrength(3))
         Catch Ex As Exception
         Finally
             If Not (Gr Is Nothing) Then
@@ -126,12 +126,12 @@ Partial Public Class Form1
     End Sub
     Private Sub getWpdata(ByRef dX As String, ByRef Bearing As String)
         'data is in radians here...
-        Dim gpslat As Double
+        Dim gpsLat As Double
         Dim gpsLon As Double
         Dim wpLatD As Double
         Dim latChar As String
         Dim lonChar As String
-        Dim dista As Double
+        Dim centralAngle As Double
         ' Position text is unsigned and gets its sign from the hemisphere labels. wpLat and wpLon
         ' are used as they stand, so they must already be signed decimal degrees.
         If Label10.Text = "S" Then
@@ -146,26 +146,26 @@ Partial Public Class Form1
         End If
         Dim wpLonD As Double
         If System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = "," Then
-            gpslat = Convert.ToDouble(latChar & LatBox.Text.Replace(".", ",")) * 3.14159 / 180
+            gpsLat = Convert.ToDouble(latChar & LatBox.Text.Replace(".", ",")) * 3.14159 / 180
             ' Both longitudes are negated here, so the formulas below work with west as positive.
             gpsLon = Convert.ToDouble(lonChar & LonBox.Text.Replace(".", ",")) * 3.14159 / 180 * -1
             wpLatD = Convert.ToDouble(wpLat.Replace(".", ",")) * 3.14159 / 180
             wpLonD = Convert.ToDouble(wpLon.Replace(".", ",")) * 3.14159 / 180 * -1
         Else
-            gpslat = Convert.ToDouble(latChar & LatBox.Text) * 3.14159 / 180
+            gpsLat = Convert.ToDouble(latChar & LatBox.Text) * 3.14159 / 180
             gpsLon = Convert.ToDouble(lonChar & LonBox.Text) * 3.14159 / 180 * -1
             wpLatD = Convert.ToDouble(wpLat) * 3.14159 / 180
             wpLonD = Convert.ToDouble(wpLon) * 3.14159 / 180 * -1
         End If
 
-        ' Spherical law of cosines: dista is the central angle in radians between the current
-        ' position and the waypoint.
-        dista = Math.Acos(Math.Sin(gpslat) * Math.Sin(wpLatD) + Math.Cos(gpslat) * Math.Cos(wpLatD) * Math.Cos(wpLonD - gpsLon))
+        ' Spherical law of cosines: the central angle in radians between the current position and
+        ' the waypoint.
+        centralAngle = Math.Acos(Math.Sin(gpsLat) * Math.Sin(wpLatD) + Math.Cos(gpsLat) * Math.Cos(wpLatD) * Math.Cos(wpLonD - gpsLon))
 
         Dim distInMet As Double
         ' 3437.7387 nautical miles per radian times 1852 m per nautical mile. For example, 0.001
         ' rad gives 3.4377 nm, which is about 6366.6 m and shows as "6.4k".
-        distInMet = dista * 3437.7387 * 1852
+        distInMet = centralAngle * 3437.7387 * 1852
 
         ' Above 99900 m the distance shows as whole kilometres ("123k"), above 999 m as kilometres
         ' with one decimal ("1.5k"), and otherwise as whole metres ("850m").
@@ -182,10 +182,10 @@ Partial Public Class Form1
         ' cosine is already the bearing. Otherwise 6.28318 (about 2π) minus it gives the bearing
         ' on the western half. 57.2958 converts radians to degrees.
         If Math.Sin(wpLonD - gpsLon) < 0 Then
-            Bea = Math.Acos((Math.Sin(wpLatD) - Math.Sin(gpslat) * Math.Cos(dista)) / (Math.Sin(dista) * Math.Cos(gpslat)))
+            Bea = Math.Acos((Math.Sin(wpLatD) - Math.Sin(gpsLat) * Math.Cos(centralAngle)) / (Math.Sin(centralAngle) * Math.Cos(gpsLat)))
             Bearing = Int(Bea * 57.295827908797776).ToString
         Else
-            Bea = Math.Acos((Math.Sin(wpLatD) - Math.Sin(gpslat) * Math.Cos(dista)) / (Math.Sin(dista) * Math.Cos(gpslat)))
+            Bea = Math.Acos((Math.Sin(wpLatD) - Math.Sin(gpsLat) * Math.Cos(centralAngle)) / (Math.Sin(centralAngle) * Math.Cos(gpsLat)))
             Bea = 6.28318 - Bea
             Bearing = Int(Bea * 57.295827908797776).ToString
         End If
@@ -212,7 +212,7 @@ Partial Public Class Form1
             If whichMap = 1 Then
                 Dim latChar As String
                 Dim lonChar As String
-                Dim url1 As String
+                Dim url As String
 
                 If Label10.Text = "S" Then
                     latChar = "-"
@@ -225,34 +225,34 @@ Partial Public Class Form1
                     lonChar = ""
                 End If
 
-                ' zooM is sent as both the width and the height in degrees of a square 148 x 148
+                ' zoom is sent as both the width and the height in degrees of a square 148 x 148
                 ' pixel map.
-                url1 = "http://homer.ssd.census.gov/cgi-bin/mapper/map.gif?lat=" & latChar & LatBox.Text & "&lon=" & lonChar & LonBox.Text & "&wid=" & zooM & "&ht=" & zooM & "&iwd=148&iht=148&mark=" & lonChar & LonBox.Text & "," & latChar & LatBox.Text
-                Dim req6 As HttpWebRequest
-                Dim resp6 As HttpWebResponse
-                Dim stream6 As IO.Stream
+                url = "http://homer.ssd.census.gov/cgi-bin/mapper/map.gif?lat=" & latChar & LatBox.Text & "&lon=" & lonChar & LonBox.Text & "&wid=" & zoom & "&ht=" & zoom & "&iwd=148&iht=148&mark=" & lonChar & LonBox.Text & "," & latChar & LatBox.Text
+                Dim req As HttpWebRequest
+                Dim resp As HttpWebResponse
+                Dim stream As IO.Stream
                 Try
-                    req6 = CType(System.Net.WebRequest.Create(url1), HttpWebRequest)
-                    req6.Timeout = 15000
+                    req = CType(System.Net.WebRequest.Create(url), HttpWebRequest)
+                    req.Timeout = 15000
                     ' KeepAlive False closes the connection after each image request.
-                    req6.KeepAlive = False
-                    resp6 = CType(req6.GetResponse(), HttpWebResponse)
-                    stream6 = resp6.GetResponseStream
-                    Me.PictureBox4.Image = New Bitmap(stream6)
-                    stream6.Close()
-                    resp6.Close()
+                    req.KeepAlive = False
+                    resp = CType(req.GetResponse(), HttpWebResponse)
+                    stream = resp.GetResponseStream
+                    Me.PictureBox4.Image = New Bitmap(stream)
+                    stream.Close()
+                    resp.Close()
                 Catch ex As Exception
                 Finally
-                    resp6 = Nothing
-                    req6 = Nothing
-                    stream6 = Nothing
+                    resp = Nothing
+                    req = Nothing
+                    stream = Nothing
                 End Try
 
             End If
             '***************************************
             '**********CENSUS.GOV TIGER MAP***************************
             If whichMap = 2 Then
-                Dim url1 As String
+                Dim url As String
                 Dim latChar As String
                 Dim lonChar As String
 
@@ -267,32 +267,32 @@ Partial Public Class Form1
                     lonChar = ""
                 End If
                 If MenuItem31.Checked = False Then
-                    url1 = "http://tiger.census.gov/cgi-bin/mapgen?lat=" & latChar & LatBox.Text & "&lon=" & lonChar & LonBox.Text & "&wid=" & zooM & "&ht=" & zooM & "&iwd=148&iht=148&mark=" & lonChar & LonBox.Text & "," & latChar & LatBox.Text
+                    url = "http://tiger.census.gov/cgi-bin/mapgen?lat=" & latChar & LatBox.Text & "&lon=" & lonChar & LonBox.Text & "&wid=" & zoom & "&ht=" & zoom & "&iwd=148&iht=148&mark=" & lonChar & LonBox.Text & "," & latChar & LatBox.Text
                 Else
                     ' The mark list is semicolon-separated "lon,lat,symbol" entries. The waypoint
                     ' is added as a second entry only while MenuItem31 is checked.
-                    url1 = "http://tiger.census.gov/cgi-bin/mapgen?lat=" & latChar & LatBox.Text & "&lon=" & lonChar & LonBox.Text & "&wid=" & zooM & "&ht=" & zooM & "&iwd=148&iht=148&mark=" & lonChar & LonBox.Text & "," & latChar & LatBox.Text & _
+                    url = "http://tiger.census.gov/cgi-bin/mapgen?lat=" & latChar & LatBox.Text & "&lon=" & lonChar & LonBox.Text & "&wid=" & zoom & "&ht=" & zoom & "&iwd=148&iht=148&mark=" & lonChar & LonBox.Text & "," & latChar & LatBox.Text & _
                     ",redstar;" & wpLon & "," & wpLat & ",cross"
                 End If
 
-                Dim req6 As HttpWebRequest
-                Dim resp6 As HttpWebResponse
-                Dim stream6 As IO.Stream
+                Dim req As HttpWebRequest
+                Dim resp As HttpWebResponse
+                Dim stream As IO.Stream
                 Try
-                    req6 = CType(System.Net.WebRequest.Create(url1), HttpWebRequest)
-                    req6.Timeout = 15000
-                    req6.KeepAlive = False
-                    resp6 = CType(req6.GetResponse(), HttpWebResponse)
-                    stream6 = resp6.GetResponseStream
-                    Me.PictureBox4.Image = New Bitmap(stream6)
-                    stream6.Close()
-                    resp6.Close()
+                    req = CType(System.Net.WebRequest.Create(url), HttpWebRequest)
+                    req.Timeout = 15000
+                    req.KeepAlive = False
+                    resp = CType(req.GetResponse(), HttpWebResponse)
+                    stream = resp.GetResponseStream
+                    Me.PictureBox4.Image = New Bitmap(stream)
+                    stream.Close()
+                    resp.Close()
 
                 Catch ex As Exception
                 Finally
-                    resp6 = Nothing
-                    req6 = Nothing
-                    stream6 = Nothing
+                    resp = Nothing
+                    req = Nothing
+                    stream = Nothing
 
                 End Try
             End If
@@ -301,11 +301,11 @@ Partial Public Class Form1
             If whichMap = 4 Then
                 Dim scoutUrl As String
                 scoutUrl = "http://" & server & "/images/" & MyCall & ".gif"
-                Dim req6 As HttpWebRequest
-                Dim resp6 As HttpWebResponse
-                Dim stream6 As IO.Stream
-                Dim bm5 As Bitmap
-                Dim gr5 As Graphics
+                Dim req As HttpWebRequest
+                Dim resp As HttpWebResponse
+                Dim stream As IO.Stream
+                Dim markedMap As Bitmap
+                Dim mapGr As Graphics
 
                 Dim latChar As String
                 Dim lonChar As String
@@ -316,12 +316,12 @@ Partial Public Class Form1
                 Dim zooM2 As String
 
                 Try
-                    req6 = CType(System.Net.WebRequest.Create(scoutUrl), HttpWebRequest)
-                    req6.Method = "GET"
-                    req6.Timeout = 10000
-                    req6.KeepAlive = False
-                    resp6 = CType(req6.GetResponse(), HttpWebResponse)
-                    stream6 = resp6.GetResponseStream
+                    req = CType(System.Net.WebRequest.Create(scoutUrl), HttpWebRequest)
+                    req.Method = "GET"
+                    req.Timeout = 10000
+                    req.KeepAlive = False
+                    resp = CType(req.GetResponse(), HttpWebResponse)
+                    stream = resp.GetResponseStream
 
                     If MenuItem31.Checked = True Then  'tag
                         If Label10.Text = "S" Then
@@ -335,12 +335,12 @@ Partial Public Class Form1
                             lonChar = ""
                         End If
 
-                        bm5 = New Bitmap(stream6)
-                        gr5 = Graphics.FromImage(bm5)
+                        markedMap = New Bitmap(stream)
+                        mapGr = Graphics.FromImage(markedMap)
 
                         ' lonZoom and latZoom are half the image's span in degrees at each zoom.
                         ' Case Else covers ".021" and any unmatched value.
-                        zooM2 = zooM
+                        zooM2 = zoom
                         Select Case zooM2
                             Case ".002"
                                 lonZoom = 0.00168
@@ -373,46 +373,46 @@ Partial Public Class Form1
                         ' leaving a 1-pixel margin at the top and left edges.
                         If pointx > 0 And pointx < 148 And pointy > 0 And pointy < 148 Then
 
-                            gr5.FillEllipse(New SolidBrush(Color.Black), (pointx - 8), (pointy - 8), 16, 16)
-                            gr5.FillEllipse(New SolidBrush(Color.Orange), (pointx - 6), (pointy - 6), 12, 12)
-                            gr5.FillEllipse(New SolidBrush(Color.Black), (pointx - 2), (pointy - 2), 4, 4)
+                            mapGr.FillEllipse(New SolidBrush(Color.Black), (pointx - 8), (pointy - 8), 16, 16)
+                            mapGr.FillEllipse(New SolidBrush(Color.Orange), (pointx - 6), (pointy - 6), 12, 12)
+                            mapGr.FillEllipse(New SolidBrush(Color.Black), (pointx - 2), (pointy - 2), 4, 4)
                         End If
 
                         ' This copies the marked map onto the image PictureBox4 already holds, so
                         ' an image must already be present. The menu handlers put a placeholder
                         ' there when maps are first switched on.
-                        gr5.Dispose()
-                        gr5 = Graphics.FromImage(Me.PictureBox4.Image)
-                        gr5.DrawImage(bm5, 0, 0)
+                        mapGr.Dispose()
+                        mapGr = Graphics.FromImage(Me.PictureBox4.Image)
+                        mapGr.DrawImage(markedMap, 0, 0)
                         Me.PictureBox4.Refresh()
 
                     Else
-                        Me.PictureBox4.Image = New Bitmap(stream6)
+                        Me.PictureBox4.Image = New Bitmap(stream)
                     End If
 
                 Catch ex As Exception
                 Finally
-                    If Not resp6 Is Nothing Then
-                        resp6.Close()
+                    If Not resp Is Nothing Then
+                        resp.Close()
                     End If
-                    If Not stream6 Is Nothing Then
-                        stream6.Close()
+                    If Not stream Is Nothing Then
+                        stream.Close()
                     End If
-                    If Not gr5 Is Nothing Then
-                        gr5.Dispose()
+                    If Not mapGr Is Nothing Then
+                        mapGr.Dispose()
                     End If
-                    If Not bm5 Is Nothing Then
-                        bm5.Dispose()
+                    If Not markedMap Is Nothing Then
+                        markedMap.Dispose()
                     End If
                 End Try
             End If
             '*******************************************************************
             '*************mapquest.com*****************************************
             If whichMap = 3 Then
-                Dim str1 As String
+                Dim page As String
                 Dim latChar As String
                 Dim lonChar As String
-                Dim url1 As String
+                Dim url As String
                 Dim zoomMq As String
 
                 If Label10.Text = "S" Then
@@ -428,7 +428,7 @@ Partial Public Class Form1
 
                 ' A smaller span in degrees maps to a higher zoom number. ".021" and any unmatched
                 ' value both give "6".
-                Select Case zooM
+                Select Case zoom
                     Case ".002"
                         zoomMq = "9"
                     Case ".005"
@@ -443,46 +443,46 @@ Partial Public Class Form1
                         zoomMq = "6"
                 End Select
 
-                url1 = "http://www.mapquest.com/pda/maps.adp?latlongtype=decimal&latitude=" & latChar & LatBox.Text & "&longitude=" & lonChar & LonBox.Text & "&zoom=" & zoomMq
+                url = "http://www.mapquest.com/pda/maps.adp?latlongtype=decimal&latitude=" & latChar & LatBox.Text & "&longitude=" & lonChar & LonBox.Text & "&zoom=" & zoomMq
 
-                str1 = Nothing
-                Dim req3 As WebRequest
-                Dim resp3 As WebResponse
+                page = Nothing
+                Dim pageReq As WebRequest
+                Dim pageResp As WebResponse
                 Dim sr As IO.StreamReader
                 Try
-                    req3 = System.Net.WebRequest.Create(url1)
-                    req3.Timeout = 18000 'tag
-                    resp3 = req3.GetResponse
-                    sr = New IO.StreamReader(resp3.GetResponseStream, System.Text.Encoding.ASCII)
-                    str1 = sr.ReadToEnd()
+                    pageReq = System.Net.WebRequest.Create(url)
+                    pageReq.Timeout = 18000 'tag
+                    pageResp = pageReq.GetResponse
+                    sr = New IO.StreamReader(pageResp.GetResponseStream, System.Text.Encoding.ASCII)
+                    page = sr.ReadToEnd()
                 Catch ex As Exception
                 Finally
                     If Not (sr Is Nothing) Then
                         sr.Close()
                     End If
-                    If Not (resp3 Is Nothing) Then
-                        resp3.Close()
+                    If Not (pageResp Is Nothing) Then
+                        pageResp.Close()
                     End If
-                    req3 = Nothing
-                    resp3 = Nothing
+                    pageReq = Nothing
+                    pageResp = Nothing
 
                 End Try
 
                 Dim leftMq As Integer
                 Dim newUrl As String
-                Dim req4 As WebRequest
-                Dim resp4 As WebResponse
-                Dim stream2 As IO.Stream
-                ' If the page request failed, str1 stays Nothing, no image is fetched, and
+                Dim mapReq As WebRequest
+                Dim mapResp As WebResponse
+                Dim mapStream As IO.Stream
+                ' If the page request failed, page stays Nothing, no image is fetched, and
                 ' PictureBox4 keeps its previous image.
-                If str1 Is Nothing Then
+                If page Is Nothing Then
                     leftMq = -1
                 Else
-                    leftMq = str1.IndexOf("http://mq-mapgend")
+                    leftMq = page.IndexOf("http://mq-mapgend")
                 End If
                 newUrl = Nothing
                 If leftMq > 0 Then
-                    newUrl = Mid(str1, leftMq + 1)
+                    newUrl = Mid(page, leftMq + 1)
                     leftMq = newUrl.IndexOf(" ")
                     If leftMq > 0 Then
                         ' The link runs up to the next space. The character just before that space
@@ -490,9 +490,9 @@ Partial Public Class Form1
                         ' such as a closing quote.
                         newUrl = Mid(newUrl, 1, leftMq - 1)
                         Try
-                            req4 = System.Net.WebRequest.Create(newUrl)
-                            resp4 = req4.GetResponse
-                            stream2 = resp4.GetResponseStream()
+                            mapReq = System.Net.WebRequest.Create(newUrl)
+                            mapResp = mapReq.GetResponse
+                            mapStream = mapResp.GetResponseStream()
 
                             If MenuItem31.Checked = True Then  'tag
                                 If Label10.Text = "S" Then
@@ -506,8 +506,8 @@ Partial Public Class Form1
                                     lonChar = ""
                                 End If
 
-                                Dim bm5 As Bitmap
-                                Dim gr5 As Graphics
+                                Dim markedMap As Bitmap
+                                Dim mapGr As Graphics
 
                                 Dim latZoom As Double
                                 Dim lonZoom As Double
@@ -516,11 +516,11 @@ Partial Public Class Form1
                                 Dim zooM2 As String
 
 
-                                bm5 = New Bitmap(stream2)
-                                gr5 = Graphics.FromImage(bm5)
+                                markedMap = New Bitmap(mapStream)
+                                mapGr = Graphics.FromImage(markedMap)
 
 
-                                zooM2 = zooM
+                                zooM2 = zoom
                                 Select Case zooM2
                                     Case ".002"
                                         lonZoom = 0.00168
@@ -547,31 +547,31 @@ Partial Public Class Form1
                                 pointy = Int((upLeftLat - Val(wpLat)) / ((latZoom * 2) / 148))
 
                                 If pointx > 0 And pointx < 148 And pointy > 0 And pointy < 148 Then
-                                    gr5.FillEllipse(New SolidBrush(Color.Black), (pointx - 8), (pointy - 8), 16, 16)
-                                    gr5.FillEllipse(New SolidBrush(Color.Orange), (pointx - 6), (pointy - 6), 12, 12)
-                                    gr5.FillEllipse(New SolidBrush(Color.Black), (pointx - 2), (pointy - 2), 4, 4)
+                                    mapGr.FillEllipse(New SolidBrush(Color.Black), (pointx - 8), (pointy - 8), 16, 16)
+                                    mapGr.FillEllipse(New SolidBrush(Color.Orange), (pointx - 6), (pointy - 6), 12, 12)
+                                    mapGr.FillEllipse(New SolidBrush(Color.Black), (pointx - 2), (pointy - 2), 4, 4)
                                 End If
 
-                                gr5.Dispose()
-                                gr5 = Graphics.FromImage(PictureBox4.Image)
-                                gr5.DrawImage(bm5, 0, 0)
+                                mapGr.Dispose()
+                                mapGr = Graphics.FromImage(PictureBox4.Image)
+                                mapGr.DrawImage(markedMap, 0, 0)
                                 Me.PictureBox4.Refresh()
-                                gr5.Dispose()
-                                bm5.Dispose()
+                                mapGr.Dispose()
+                                markedMap.Dispose()
                             Else
-                                Me.PictureBox4.Image = New Bitmap(stream2)
+                                Me.PictureBox4.Image = New Bitmap(mapStream)
                             End If
                         Catch ex As Exception
                         Finally
-                            If Not (stream2 Is Nothing) Then
-                                stream2.Close()
+                            If Not (mapStream Is Nothing) Then
+                                mapStream.Close()
                             End If
-                            If Not (resp4 Is Nothing) Then
-                                resp4.Close()
+                            If Not (mapResp Is Nothing) Then
+                                mapResp.Close()
                             End If
-                            stream2 = Nothing
-                            req4 = Nothing
-                            resp4 = Nothing
+                            mapStream = Nothing
+                            mapReq = Nothing
+                            mapResp = Nothing
 
                         End Try
 
@@ -599,7 +599,7 @@ Partial Public Class Form1
     Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
         ' These zoom strings must match the Case strings in getMap exactly, or the Case Else spans
         ' and zoom are used.
-        zooM = ".002"
+        zoom = ".002"
         Me.MenuItem11.Checked = True
         Me.MenuItem12.Checked = False
         Me.MenuItem13.Checked = False
@@ -617,7 +617,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
-        zooM = ".005"
+        zoom = ".005"
         Me.MenuItem11.Checked = False
         Me.MenuItem12.Checked = True
         Me.MenuItem13.Checked = False
@@ -633,7 +633,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
-        zooM = ".021"
+        zoom = ".021"
         Me.MenuItem11.Checked = False
         Me.MenuItem12.Checked = False
         Me.MenuItem13.Checked = True
@@ -649,7 +649,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
-        zooM = ".1"
+        zoom = ".1"
         Me.MenuItem11.Checked = False
         Me.MenuItem12.Checked = False
         Me.MenuItem13.Checked = False
@@ -665,7 +665,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
-        zooM = ".4"
+        zoom = ".4"
         Me.MenuItem11.Checked = False
         Me.MenuItem12.Checked = False
         Me.MenuItem13.Checked = False

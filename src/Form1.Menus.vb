@@ -94,24 +94,23 @@ Partial Public Class Form1
     End Function
     Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click
         Dim writer As System.IO.StreamWriter
-        Dim i As String = ""
+        Dim shifted As String = ""
         Dim z As Integer
-        Dim m As String
         If MenuItem28.Checked = True Then
             MenuItem28.Checked = False
             Dim enc() As Char = pword.ToCharArray
             For z = 0 To (pword.Length - 1)
-                i = i & Chr(Asc(enc(z)) + 31)
+                shifted = shifted & Chr(Asc(enc(z)) + 31)
             Next z
             writer = New System.IO.StreamWriter("\My Documents\finduSave.txt", False)
             writer.WriteLine(server)
             If mapKey = "bubba" Then
-                Dim m1 As String = MyCall & "*bubba"
-                writer.WriteLine(m1)
+                Dim callLine As String = MyCall & "*bubba"
+                writer.WriteLine(callLine)
             Else
                 writer.WriteLine(MyCall)
             End If
-            writer.WriteLine(i)
+            writer.WriteLine(shifted)
             writer.WriteLine(cPort)
             writer.WriteLine(interval)
             writer.WriteLine(mph)
@@ -124,18 +123,18 @@ Partial Public Class Form1
         Else
             MenuItem28.Checked = True
             Dim enc() As Char = pword.ToCharArray
-            For m1 As Integer = 0 To (pword.Length - 1)
-                m = m & Chr(Asc(enc(m1)) + 31)
-            Next m1
+            For z = 0 To (pword.Length - 1)
+                shifted = shifted & Chr(Asc(enc(z)) + 31)
+            Next z
             writer = New System.IO.StreamWriter("\My Documents\finduSave.txt", False)
             writer.WriteLine(server)
             If mapKey = "bubba" Then
-                Dim m2 As String = MyCall & "*bubba"
-                writer.WriteLine(m2)
+                Dim callLine As String = MyCall & "*bubba"
+                writer.WriteLine(callLine)
             Else
                 writer.WriteLine(MyCall)
             End If
-            writer.WriteLine(m)
+            writer.WriteLine(shifted)
             writer.WriteLine(cPort)
             writer.WriteLine(interval)
             writer.WriteLine(mph)
@@ -504,21 +503,21 @@ Partial Public Class Form1
     Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         Dim enc() As Char = pword.ToCharArray
         Dim z As Integer
-        Dim m As String = ""
-        Dim abc As String
+        Dim shifted As String = ""
+        Dim callLine As String
         For z = 0 To (pword.Length - 1)
-            m = m & Chr(Asc(enc(z)) + 31)
+            shifted = shifted & Chr(Asc(enc(z)) + 31)
         Next z
         Dim writer As System.IO.StreamWriter
         writer = New System.IO.StreamWriter("\My Documents\finduSave.txt", False)
         writer.WriteLine(server)
         If mapKey = "bubba" Then
-            abc = MyCall & "*bubba"
-            writer.WriteLine(abc)
+            callLine = MyCall & "*bubba"
+            writer.WriteLine(callLine)
         Else
             writer.WriteLine(MyCall)
         End If
-        writer.WriteLine(m)
+        writer.WriteLine(shifted)
         writer.WriteLine(cPort)
         writer.WriteLine(interval)
         writer.WriteLine(mph)

@@ -13,10 +13,10 @@ Partial Public Class Form1
         objLicense.LicenseKey = "YOUR-SERIALNET-LICENSE-KEY"
 
         Dim TempAr() As String
-        Dim passwOrd As String
+        Dim storedPassword As String
         Dim pwstr As String
         Dim adder As Integer
-        Dim [chAr]() As Char
+        Dim passwordChars() As Char
         Dim i As Integer
         Dim stRead As System.IO.StreamReader
         Dim autoStart As Boolean
@@ -35,7 +35,7 @@ Partial Public Class Form1
                 stRead = New System.IO.StreamReader("\My Documents\finduSave.txt")
                 server = stRead.ReadLine
                 MyCall = stRead.ReadLine
-                passwOrd = stRead.ReadLine
+                storedPassword = stRead.ReadLine
                 cPort = CType(stRead.ReadLine, Integer)
                 interval = CType(stRead.ReadLine, Integer)
                 mph = CType(stRead.ReadLine, Boolean)
@@ -44,10 +44,10 @@ Partial Public Class Form1
                 bRate = CType(stRead.ReadLine, Integer)
                 wpLat = stRead.ReadLine
                 wpLon = stRead.ReadLine
-                [chAr] = passwOrd.ToCharArray
+                passwordChars = storedPassword.ToCharArray
                 pword = ""
-                For i = 0 To passwOrd.Length - 1
-                    adder = Asc([chAr](i))
+                For i = 0 To storedPassword.Length - 1
+                    adder = Asc(passwordChars(i))
                     adder = adder - 31
                     pwstr = Chr(adder)
                     pword = pword & pwstr
@@ -190,10 +190,10 @@ Partial Public Class Form1
                     myArray = nmea.Split(dataArr)
 
                     If myArray(2) = "1" Then 'only info from m1 of 2 messages
-                        siGs(0) = Val(myArray(7))
-                        siGs(1) = Val(myArray(11))
-                        siGs(2) = Val(myArray(15))
-                        siGs(3) = Val(myArray(19))
+                        signalStrength(0) = Val(myArray(7))
+                        signalStrength(1) = Val(myArray(11))
+                        signalStrength(2) = Val(myArray(15))
+                        signalStrength(3) = Val(myArray(19))
                         PictureBox3.Invalidate()
                     End If
                     objPort.StartTrigger = "$GPRMC"
@@ -210,8 +210,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim thisCom As String
-        thisCom = objPort.StartTrigger
+        Dim savedTrigger As String
+        savedTrigger = objPort.StartTrigger
         objPort.StartTrigger = "stop"
         Timer1.Enabled = False
         Timer2.Enabled = False
@@ -233,32 +233,32 @@ Partial Public Class Form1
             lastLat = LatBox.Text
             lastLon = LonBox.Text
 
-            Dim weBpage As String
+            Dim webPage As String
 
             If server = "www.findu.com" Then
-                weBpage = "http://" & server & "/cgi-bin/inputpos.cgi?call=" & MyCall & "&passwd=" & System.Uri.EscapeDataString(pword) & "&lat=" & latSignVar & Trim(LatBox.Text) & "&lon=" & lonSignVar & Trim(LonBox.Text)
+                webPage = "http://" & server & "/cgi-bin/inputpos.cgi?call=" & MyCall & "&passwd=" & Uri.EscapeDataString(pword) & "&lat=" & latSignVar & Trim(LatBox.Text) & "&lon=" & lonSignVar & Trim(LonBox.Text)
             Else
-                Dim iSmap As String
+                Dim serverMap As String
                 If whichMap = 4 Then
-                    iSmap = "yes"
+                    serverMap = "yes"
                 Else
-                    iSmap = "no"
+                    serverMap = "no"
                 End If
-                weBpage = "http://" & server & "/webform1.aspx?name=" & MyCall & "&latitude=" & latSignVar & Trim(LatBox.Text) & "&longitude=" & lonSignVar & Trim(LonBox.Text) & "&speed=" & Trim(speedBox.Text) & "&msg=" & System.Uri.EscapeDataString(serverMsg) & "&clearTrac=" & clearTrac & "&zoom=" & zooM & "&crs=" & crsBox.Text & "&ver=" & Version & "&alt=" & Label7.Text & "&passwd=" & System.Uri.EscapeDataString(pword) & "&Smap=" & iSmap
+                webPage = "http://" & server & "/webform1.aspx?name=" & MyCall & "&latitude=" & latSignVar & Trim(LatBox.Text) & "&longitude=" & lonSignVar & Trim(LonBox.Text) & "&speed=" & Trim(speedBox.Text) & "&msg=" & Uri.EscapeDataString(serverMsg) & "&clearTrac=" & clearTrac & "&zoom=" & zoom & "&crs=" & crsBox.Text & "&ver=" & Version & "&alt=" & Label7.Text & "&passwd=" & Uri.EscapeDataString(pword) & "&Smap=" & serverMap
             End If
 
             Dim resStream As Stream
             Dim res As HttpWebResponse
             Dim sr As StreamReader
-            Dim uRi As Uri
+            Dim pageUri As Uri
 
             Dim req As HttpWebRequest
             Dim myResponse As String
             Dim tstart As Integer
 
             Try
-                uRi = New Uri(weBpage)
-                req = WebRequest.Create(uRi)
+                pageUri = New Uri(webPage)
+                req = WebRequest.Create(pageUri)
                 req.Method = "GET"
                 req.Timeout = 20000
                 req.KeepAlive = False
@@ -297,7 +297,7 @@ Partial Public Class Form1
                 End If
 
             Finally
-                uRi = Nothing
+                pageUri = Nothing
                 If Not (res Is Nothing) Then
                     res.Close()
                 End If
@@ -334,7 +334,7 @@ Partial Public Class Form1
             If lostConFlag = False Then
                 getMap()
             End If
-            objPort.StartTrigger = thisCom
+            objPort.StartTrigger = savedTrigger
             Timer1.Enabled = True
 
 
@@ -346,14 +346,14 @@ Partial Public Class Form1
             counter_stop = counter_start.AddMilliseconds(interval)
         Else
             Try
-                Dim noFix As String
+                Dim satLock As String
                 If aquiredSats = "V" Then
-                    noFix = "No"
+                    satLock = "No"
                 Else
-                    noFix = "Yes"
+                    satLock = "Yes"
                 End If
-                TextBox1.Text = "MinDx=" & CStr(minDx) & " & dxSince=" & CType(dxSinceUpdate, String) & vbCrLf & "Sat-Lock = " & noFix & vbCrLf & "Did not update server" & vbCrLf
-                objPort.StartTrigger = thisCom
+                TextBox1.Text = "MinDx=" & CStr(minDx) & " & dxSince=" & CType(dxSinceUpdate, String) & vbCrLf & "Sat-Lock = " & satLock & vbCrLf & "Did not update server" & vbCrLf
+                objPort.StartTrigger = savedTrigger
                 Timer1.Enabled = True
 
 
@@ -396,7 +396,7 @@ Partial Public Class Form1
 
     Private Sub getDxSinceUpdate()
         Try
-            Dim volTage As Decimal
+            Dim distanceKm As Decimal
             If (Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ",") Then
                 Dim trmlastLat As String = Trim(lastLat.ToString.Replace(".", ","))
                 Dim trmlastLon As String = Trim(lastLon.ToString.Replace(".", ","))
@@ -410,8 +410,8 @@ Partial Public Class Form1
                 Dim latEnd As Decimal = Convert.ToDecimal(trmlatBoxText)
                 Dim lonEnd As Decimal = Convert.ToDecimal(trmlonBoxText)
 
-                volTage = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
-                dxSinceUpdate = Convert.ToInt32(Int((volTage) * (New Decimal(1000))))
+                distanceKm = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
+                dxSinceUpdate = Convert.ToInt32(Int((distanceKm) * (New Decimal(1000))))
                 Label3.Text = "dx:" & dxSinceUpdate & "m"
             Else
                 Dim latStart As Decimal = Convert.ToDecimal(lastLat)
@@ -419,8 +419,8 @@ Partial Public Class Form1
                 Dim latEnd As Decimal = Convert.ToDecimal(LatBox.Text)
                 Dim lonEnd As Decimal = Convert.ToDecimal(LonBox.Text)
 
-                volTage = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
-                dxSinceUpdate = Convert.ToInt32(Int((volTage) * (New Decimal(1000))))
+                distanceKm = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
+                dxSinceUpdate = Convert.ToInt32(Int((distanceKm) * (New Decimal(1000))))
                 Label3.Text = "dx:" & dxSinceUpdate & "m"
             End If
         Catch ex As Exception
@@ -498,28 +498,28 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Function convertCoord(ByVal numBer As String)
+    Private Function convertCoord(ByVal coord As String)
         Dim numIndex As Integer
-        Dim num1, num2 As String
+        Dim degrees, minutes As String
         Dim num As Double
         Dim myStrg As String
         Try
-            numIndex = numBer.IndexOf(".")
+            numIndex = coord.IndexOf(".")
             If numIndex > 3 Then
-                num1 = Microsoft.VisualBasic.Left(numBer, numIndex - 2)
-                num2 = Mid(numBer, numIndex - 1)
+                degrees = Microsoft.VisualBasic.Left(coord, numIndex - 2)
+                minutes = Mid(coord, numIndex - 1)
                 If (Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ",") Then
-                    num2 = Trim(num2.Replace(".", ","))
+                    minutes = Trim(minutes.Replace(".", ","))
                 End If
-                num = Convert.ToDouble(num2) / 60.0
+                num = Convert.ToDouble(minutes) / 60.0
                 myStrg = num.ToString(".000000")
-                numBer = num1 & Trim(myStrg)
-                numBer = Trim(numBer.Replace(",", "."))
-                numBer = Regex.Replace(numBer, "[^0-9,^.]", "")
-                Return numBer
+                coord = degrees & Trim(myStrg)
+                coord = Trim(coord.Replace(",", "."))
+                coord = Regex.Replace(coord, "[^0-9,^.]", "")
+                Return coord
             Else
-                numBer = "94.1111"
-                Return numBer
+                coord = "94.1111"
+                Return coord
             End If
 
 

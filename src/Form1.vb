@@ -154,7 +154,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' In Visual Basic the 4 is the upper bound, so this array has five elements, indexed 0 to 4.
     ''' </summary>
-    Private siGs(4) As Integer
+    Private signalStrength(4) As Integer
     Private serverMsg As String = "*"
     Private aquiredSats As String = "V"
     ''' <summary>
@@ -162,10 +162,10 @@ Partial Public Class Form1
     ''' </summary>
     Private myBitMap As New System.Drawing.Bitmap(32, 88)
     ''' <summary>
-    ''' zooM is kept as text with no leading zero. Any arithmetic must parse it first, and
+    ''' zoom is kept as text with no leading zero. Any arithmetic must parse it first, and
     ''' concatenation uses the literal as written.
     ''' </summary>
-    Private zooM As String = ".005"
+    Private zoom As String = ".005"
     Private whichMap As Integer
     ''' <summary>
     ''' clearTrac is a string rather than a Boolean, so any test against it must match the exact

@@ -51,7 +51,7 @@ Public Class GpsTests
         ' A GSV sentence while RMC is awaited is passed over.
         gps.Send(Gsv, Rmc)
         Assert.True(Pump(Function() port.StartTrigger = "$GPGGA"))
-        Assert.Equal(0, CType(GetField(form, "siGs"), Integer())(0))
+        Assert.Equal(0, CType(GetField(form, "signalStrength"), Integer())(0))
         Assert.Equal(Format(Now, "HH:") & "20", form.Label5.Text)
         Assert.Equal("A", GetField(form, "aquiredSats"))
         Assert.Equal("45.500000", form.LatBox.Text)
@@ -77,7 +77,7 @@ Public Class GpsTests
         Assert.Equal("50", form.Label7.Text)
         gps.Send(Gsv)
         Assert.True(Pump(Function() port.StartTrigger = "$GPRMC"))
-        Assert.Equal({46, 41, 39, 45, 0}, CType(GetField(form, "siGs"), Integer()))
+        Assert.Equal({46, 41, 39, 45, 0}, CType(GetField(form, "signalStrength"), Integer()))
     End Sub
 
     <Fact>
@@ -86,7 +86,7 @@ Public Class GpsTests
         Dim form As Form1 = StartWithGps(gps)
         PressButton(form, 1)
         gps.Send(Rmc, Gga, Rmc, Gga, Gsv)
-        Assert.True(Pump(Function() CType(GetField(form, "siGs"), Integer())(0) = 46))
+        Assert.True(Pump(Function() CType(GetField(form, "signalStrength"), Integer())(0) = 46))
         Dim bitmap As Bitmap = CType(GetField(form, "myBitMap"), Bitmap)
         form.PictureBox3.Refresh()
         Assert.Equal(Color.Green.ToArgb(), bitmap.GetPixel(15, 15).ToArgb())
