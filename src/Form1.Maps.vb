@@ -313,7 +313,6 @@ Partial Public Class Form1
                 Dim lonZoom As Double
                 Dim pointx As Integer
                 Dim pointy As Integer
-                Dim zooM2 As String
 
                 Try
                     req = CType(System.Net.WebRequest.Create(scoutUrl), HttpWebRequest)
@@ -340,8 +339,7 @@ Partial Public Class Form1
 
                         ' lonZoom and latZoom are half the image's span in degrees at each zoom.
                         ' Case Else covers ".021" and any unmatched value.
-                        zooM2 = zoom
-                        Select Case zooM2
+                        Select Case zoom
                             Case ".002"
                                 lonZoom = 0.00168
                                 latZoom = 0.00073
@@ -513,15 +511,13 @@ Partial Public Class Form1
                                 Dim lonZoom As Double
                                 Dim pointx As Integer
                                 Dim pointy As Integer
-                                Dim zooM2 As String
 
 
                                 markedMap = New Bitmap(mapStream)
                                 mapGr = Graphics.FromImage(markedMap)
 
 
-                                zooM2 = zoom
-                                Select Case zooM2
+                                Select Case zoom
                                     Case ".002"
                                         lonZoom = 0.00168
                                         latZoom = 0.00073

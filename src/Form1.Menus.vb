@@ -172,7 +172,7 @@ Partial Public Class Form1
         Dim resp As Integer
         Dim n As Integer
         resp = MsgBox("Cold Start?", MsgBoxStyle.YesNo)
-        If resp = 6 Then
+        If resp = MsgBoxResult.Yes Then
             objPort.Enabled = False
             ToolBarButton1.ImageIndex = 0
             TextBox1.Text = ""

@@ -12,7 +12,6 @@ Partial Public Class Form1
         Dim objLicense As SerialNET.License = New SerialNET.License
         objLicense.LicenseKey = "YOUR-SERIALNET-LICENSE-KEY"
 
-        Dim TempAr() As String
         Dim storedPassword As String
         Dim pwstr As String
         Dim adder As Integer
@@ -110,15 +109,14 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub objPort_OnRead(ByVal Data As String) Handles objPort.OnRead
+    Private Sub objPort_OnRead(ByVal nmea As String) Handles objPort.OnRead
         ' Port is new Data
-        Dim dataArr() As Char, delim As String, nmea As String, myArray() As String, typeSent As String
+        Dim dataArr() As Char, delim As String, myArray() As String, typeSent As String
         Dim nowKnots As Double
         myArray = Nothing
         delim = ",*" & vbCrLf
         dataArr = delim.ToCharArray()
         Try
-            nmea = Data
             typeSent = Mid(nmea, 1, 6)
             Select Case typeSent
                 Case "$GPRMC"
@@ -263,7 +261,7 @@ Partial Public Class Form1
                 req.Timeout = 20000
                 req.KeepAlive = False
 
-                res = CType(req.GetResponse, WebResponse)
+                res = req.GetResponse
                 resStream = res.GetResponseStream()
 
                 sr = New StreamReader(resStream, System.Text.Encoding.UTF8)
@@ -398,11 +396,11 @@ Partial Public Class Form1
         Try
             Dim distanceKm As Decimal
             If (Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ",") Then
-                Dim trmlastLat As String = Trim(lastLat.ToString.Replace(".", ","))
-                Dim trmlastLon As String = Trim(lastLon.ToString.Replace(".", ","))
+                Dim trmlastLat As String = Trim(lastLat.Replace(".", ","))
+                Dim trmlastLon As String = Trim(lastLon.Replace(".", ","))
 
-                Dim trmlatBoxText As String = Trim(LatBox.Text.ToString.Replace(".", ","))
-                Dim trmlonBoxText As String = Trim(LonBox.Text.ToString.Replace(".", ","))
+                Dim trmlatBoxText As String = Trim(LatBox.Text.Replace(".", ","))
+                Dim trmlonBoxText As String = Trim(LonBox.Text.Replace(".", ","))
 
 
                 Dim latStart As Decimal = Convert.ToDecimal(trmlastLat)
@@ -411,7 +409,7 @@ Partial Public Class Form1
                 Dim lonEnd As Decimal = Convert.ToDecimal(trmlonBoxText)
 
                 distanceKm = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
-                dxSinceUpdate = Convert.ToInt32(Int((distanceKm) * (New Decimal(1000))))
+                dxSinceUpdate = Convert.ToInt32(Int(distanceKm * 1000))
                 Label3.Text = "dx:" & dxSinceUpdate & "m"
             Else
                 Dim latStart As Decimal = Convert.ToDecimal(lastLat)
@@ -420,7 +418,7 @@ Partial Public Class Form1
                 Dim lonEnd As Decimal = Convert.ToDecimal(LonBox.Text)
 
                 distanceKm = 111.12 * 180 / 3.14159 * Math.Acos((Math.Sin(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Sin(Convert.ToDouble(latEnd) * 3.14159 / 180)) + (Math.Cos(Convert.ToDouble(latStart) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(latEnd) * 3.14159 / 180)) * (Math.Cos(Convert.ToDouble(lonEnd - lonStart) * 3.14159 / 180)))
-                dxSinceUpdate = Convert.ToInt32(Int((distanceKm) * (New Decimal(1000))))
+                dxSinceUpdate = Convert.ToInt32(Int(distanceKm * 1000))
                 Label3.Text = "dx:" & dxSinceUpdate & "m"
             End If
         Catch ex As Exception

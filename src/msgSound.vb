@@ -46,7 +46,7 @@ Public Class msgSound
         If m_fileName IsNot Nothing Then
             ' SND_ASYNC makes Play return at once while the sound continues, and SND_FILENAME
             ' makes PlaySound read the string as a file path.
-            WCE_PlaySound(m_fileName, IntPtr.Zero, Fix(Flags.SND_FILENAME Or Flags.SND_ASYNC))
+            WCE_PlaySound(m_fileName, IntPtr.Zero, Flags.SND_FILENAME Or Flags.SND_ASYNC)
         Else
             MsgBox("Copy a .wav file to My Documents", MsgBoxStyle.Information)
         End If
